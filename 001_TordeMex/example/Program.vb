@@ -2,10 +2,10 @@
 Module Program
    Sub Main()
       Dim pad As New TordeMex.UserControl1 With {.Dock = DockStyle.Fill}
-      Dim box As New TextBox With {.Name = "box", .Dock = DockStyle.Bottom}
-      Dim save As New Button With {.Name = "save", .Text = "GetInkData_64", .Dock = DockStyle.Bottom}
-      Dim load As New Button With {.Name = "load", .Text = "LoadInkData_64", .Dock = DockStyle.Bottom}
-      Dim info As New Label With {.Name = "info", .Dock = DockStyle.Bottom}
+      Dim box As New TextBox With {.Dock = DockStyle.Bottom}
+      Dim save As New Button With {.Text = "GetInkData_64", .Dock = DockStyle.Bottom}
+      Dim load As New Button With {.Text = "LoadInkData_64", .Dock = DockStyle.Bottom}
+      Dim info As New Label With {.Dock = DockStyle.Bottom}
       AddHandler save.Click, Sub()
                                 box.Text = pad.GetInkData_64()
                                 info.Text = pad.CurrentColor

@@ -8,10 +8,10 @@ static class Program
     static void Main()
     {
         var pad = new RaldeBex.UserControl1 { Dock = DockStyle.Fill };
-        var box = new TextBox { Name = "box", Dock = DockStyle.Bottom };
-        var save = new Button { Name = "save", Text = "GetInkData_64", Dock = DockStyle.Bottom };
-        var load = new Button { Name = "load", Text = "LoadInkData_64", Dock = DockStyle.Bottom };
-        var info = new Label { Name = "info", Dock = DockStyle.Bottom };
+        var box = new TextBox { Dock = DockStyle.Bottom };
+        var save = new Button { Text = "GetInkData_64", Dock = DockStyle.Bottom };
+        var load = new Button { Text = "LoadInkData_64", Dock = DockStyle.Bottom };
+        var info = new Label { Dock = DockStyle.Bottom };
         save.Click += (s, e) => { box.Text = pad.GetInkData_64(); info.Text = pad.CurrentColor; };
         load.Click += (s, e) =>
         {

@@ -141,7 +141,7 @@ namespace Microsoft.Ink
 
         public bool Enabled { get; set; }
 
-        public InkOverlayEditingMode EditingMode { get; set; } = InkOverlayEditingMode.Ink;
+        public InkOverlayEditingMode EditingMode { get; set; }
 
         public DrawingAttributes DefaultDrawingAttributes { get; } = new DrawingAttributes();
 
