@@ -2,11 +2,14 @@
 Partial Class UserControl1
    Inherits System.Windows.Forms.UserControl
 
-   'UserControl overrides dispose to clean up the component list.
+   'UserControl overrides dispose to clean up the component list and the ink overlay.
    <System.Diagnostics.DebuggerNonUserCode()> _
    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
       If disposing AndAlso components IsNot Nothing Then
          components.Dispose()
+      End If
+      If disposing AndAlso inkO IsNot Nothing Then
+         inkO.Dispose()
       End If
       MyBase.Dispose(disposing)
    End Sub

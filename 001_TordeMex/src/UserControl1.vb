@@ -3,6 +3,8 @@ Public Class UserControl1
    Private inkO As Microsoft.Ink.InkOverlay
 
    Private Sub UserControl1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+      ' A LoadInkData_64 call before the first Load has already made the overlay and its ink.
+      If Not inkO Is Nothing Then Return
       inkO = New Microsoft.Ink.InkOverlay(Me)
       inkO.Enabled = True
    End Sub
@@ -49,9 +51,9 @@ Public Class UserControl1
          ' Ink.Load works only on a fresh, empty Ink object, so the overlay is replaced rather
          ' than reused.
          inkO.Dispose()
-         inkO = New Microsoft.Ink.InkOverlay(Me)
-         inkO.Enabled = True
       End If
+      inkO = New Microsoft.Ink.InkOverlay(Me)
+      inkO.Enabled = True
 
       inkO.Ink.Load(bytes)
       Invalidate()

@@ -4,8 +4,8 @@ Public Class PadTests
    Private Shared ReadOnly Black As Integer = Color.Black.ToArgb(), Red As Integer = Color.Red.ToArgb(),
       Navy As Integer = Color.Navy.ToArgb(), Green As Integer = Color.Green.ToArgb()
 
-   Private Shared Function Open() As UserControl1
-      Dim pad As New UserControl1()
+   Private Shared Function Open(Optional pad As UserControl1 = Nothing) As UserControl1
+      pad = If(pad, New UserControl1())
       Dim form As New Form()
       form.Controls.Add(pad)
       form.Show()
@@ -109,6 +109,12 @@ Public Class PadTests
       Assert.Equal(Red, Pixel([to], 70, 60))
       Assert.Equal(Green, Pixel([to], 70, 100))
       Assert.Equal([to].BackColor.ToArgb(), Pixel([to], 70, 140))
+      ' A pad loaded before it is first shown keeps that drawing once shown.
+      Dim early As New UserControl1()
+      early.LoadInkData_64(from.GetInkData_64())
+      Open(early)
+      Assert.Equal(Red, Pixel(early, 70, 60))
+      Assert.Equal(from.GetInkData_64(), early.GetInkData_64())
    End Sub
 
    <Fact>

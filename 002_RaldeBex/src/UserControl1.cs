@@ -50,9 +50,9 @@ namespace RaldeBex
             if (inkO != null)
             {
                 inkO.Dispose();
-                inkO = new InkOverlay(this);                
-                inkO.Enabled = true;
             }
+            inkO = new InkOverlay(this);
+            inkO.Enabled = true;
 
             inkO.Ink.Load(imageBytes);
             this.Invalidate();
@@ -71,11 +71,18 @@ namespace RaldeBex
             {
                 components.Dispose();
             }
+            if ((disposing) && (inkO != null))
+            {
+                inkO.Dispose();
+            }
             base.Dispose(disposing);
         }
 
         private void UserControl1_Load(object sender, EventArgs e)
         {
+            // A LoadInkData_64 call before the first Load has already made the overlay and its ink.
+            if (inkO != null)
+                return;
             inkO = new InkOverlay(this);
             inkO.Enabled = true;
         }

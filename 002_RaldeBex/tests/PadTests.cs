@@ -11,9 +11,9 @@ public class PadTests
 {
     static readonly int Black = Color.Black.ToArgb(), Red = Color.Red.ToArgb(), Navy = Color.Navy.ToArgb(), Green = Color.Green.ToArgb();
 
-    static UserControl1 Open()
+    static UserControl1 Open(UserControl1 pad = null)
     {
-        var pad = new UserControl1();
+        pad = pad ?? new UserControl1();
         var form = new Form();
         form.Controls.Add(pad);
         form.Show();
@@ -119,6 +119,12 @@ public class PadTests
         Assert.Equal(Red, Pixel(to, 70, 60));
         Assert.Equal(Green, Pixel(to, 70, 100));
         Assert.Equal(to.BackColor.ToArgb(), Pixel(to, 70, 140));
+        // A pad loaded before it is first shown keeps that drawing once shown.
+        var early = new UserControl1();
+        early.LoadInkData_64(from.GetInkData_64());
+        Open(early);
+        Assert.Equal(Red, Pixel(early, 70, 60));
+        Assert.Equal(from.GetInkData_64(), early.GetInkData_64());
     }
 
     [Fact]
