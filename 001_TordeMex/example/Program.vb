@@ -13,7 +13,7 @@ Module Program
       AddHandler load.Click, Sub()
                                 Try
                                    pad.LoadInkData_64(box.Text)
-                                Catch ex As FormatException
+                                Catch ex As Exception
                                    info.Text = ex.Message
                                 End Try
                              End Sub

@@ -16,7 +16,7 @@ static class Program
         load.Click += (s, e) =>
         {
             try { pad.LoadInkData_64(box.Text); }
-            catch (FormatException ex) { info.Text = ex.Message; }
+            catch (Exception ex) { info.Text = ex.Message; }
         };
         var form = new Form { Text = "RaldeBex", ClientSize = new Size(400, 360) };
         form.Controls.AddRange(new Control[] { pad, box, save, load, info });
