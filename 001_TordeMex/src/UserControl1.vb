@@ -38,8 +38,8 @@ Public Class UserControl1
       If inkO.Ink.Strokes.Count = 0 Then
          Return "empty"
       Else
-         Dim ms() As Byte = inkO.Ink.Save(Microsoft.Ink.PersistenceFormat.Gif, Microsoft.Ink.CompressionMode.NoCompression)
-         Return Convert.ToBase64String(ms)
+         Dim data() As Byte = inkO.Ink.Save(Microsoft.Ink.PersistenceFormat.Gif, Microsoft.Ink.CompressionMode.NoCompression)
+         Return Convert.ToBase64String(data)
       End If
    End Function
 

@@ -33,9 +33,7 @@ namespace RaldeBex
                 return "empty";
 
             var data = inkO.Ink.Save(PersistenceFormat.Gif, CompressionMode.NoCompression);
-            string base64String=Convert.ToBase64String(data);
-
-            return base64String;
+            return Convert.ToBase64String(data);
         }
 
         /// <summary>
@@ -62,7 +60,7 @@ namespace RaldeBex
         {
             // The buttons use named colours, so this reads "Black", "Red", "Navy" or "Green" after
             // a colour is picked.
-            get { Color c = inkO.DefaultDrawingAttributes.Color; return c.Name; }
+            get { return inkO.DefaultDrawingAttributes.Color.Name; }
         }
 
         protected override void Dispose(bool disposing)
